@@ -1,0 +1,74 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program from its Sub Main and acts on its forms from inside its message loop, as a
+''' user would.
+''' </summary>
+Public Module Helper
+    Private mexcFailure As Exception
+
+    ''' <summary>Runs act once a visible open form meets blnMatch; a failure closes all and is rethrown by Run.</summary>
+    Public Sub OnForm(ByVal blnMatch As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+        Dim tm As New Timer With {.Interval = 300}
+        AddHandler tm.Tick, Sub()
+                                Dim frm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso blnMatch(f))
+                                If frm Is Nothing Then Exit Sub
+                                tm.Stop()
+                                Try
+                                    act(frm)
+                                Catch ex As Exception
+                                    mexcFailure = ex
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse.ToArray
+                                        f.Close()
+                                    Next
+                                End Try
+                            End Sub
+        tm.Start()
+    End Sub
+
+    Public Sub OnForm(Of T As Form)(ByVal act As Action(Of T))
+        OnForm(Function(f) TypeOf f Is T, Sub(f) act(f))
+    End Sub
+
+    ''' <summary>Starts the program, runs act on the conditions screen, then closes it with F1.</summary>
+    Public Sub Run(ByVal act As Action(Of mFrmプリント範囲))
+        mexcFailure = Nothing
+        OnForm(Of mFrmプリント範囲)(Sub(f)
+                                     act(f)
+                                     f.CntFP.cntFkey_Down_Chk(1)
+                                 End Sub)
+        mdlSK5011.Main()
+        If mexcFailure IsNot Nothing Then Throw New Exception("in the program's loop", mexcFailure)
+    End Sub
+
+    ''' <summary>Sets the dates and ticks the stores (the seed's store condition is the selection), then F12.</summary>
+    Public Sub Execute(ByVal f As mFrmプリント範囲, ByVal strFrom As String, ByVal strTo As String, ByVal ParamArray intTenpo() As Integer)
+        f.txt年月日３From.Text = strFrom
+        f.txt年月日３To.Text = strTo
+        For intI As Integer = 0 To f.gFrm店舗選択.mintTenpo_Max - 1
+            f.gFrm店舗選択.mudtTENPO_SET(intI).blnTSEL = intTenpo.Contains(f.gFrm店舗選択.mudtTENPO_SET(intI).intCd)
+        Next
+        f.CntFP.cntFkey_Down_Chk(12)
+    End Sub
+
+    ''' <summary>Presses a key on a form as the keyboard does, through its KeyDown.</summary>
+    Public Sub PressKey(ByVal f As Form, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>Answers the next save dialog with strFile: the file name box, then its Save button.</summary>
+    Public Sub AnswerSave(ByVal strFile As String)
+        OnForm(Function(f) TypeOf f.AcceptButton Is Button AndAlso TypeOf f Is Form AndAlso Not f.GetType.Assembly.GetName.Name.StartsWith("SK5011"),
+               Sub(f)
+                   Dim cmb As ComboBox = Controls(f).OfType(Of ComboBox).First(Function(c) c.Text.Contains("."))
+                   cmb.Text = strFile
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub)
+    End Sub
+
+    Private Function Controls(ByVal ctl As Control) As IEnumerable(Of Control)
+        Return ctl.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+End Module
