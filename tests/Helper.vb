@@ -8,10 +8,12 @@ Imports System.Reflection
 ''' </summary>
 Public Module Helper
     Private mexcFailure As Exception
+    Private ReadOnly mlstTimers As New List(Of Timer)
 
     ''' <summary>Runs act once a visible open form meets blnMatch; a failure closes all and is rethrown by Run.</summary>
     Public Sub OnForm(ByVal blnMatch As Func(Of Form, Boolean), ByVal act As Action(Of Form))
         Dim tm As New Timer With {.Interval = 300}
+        mlstTimers.Add(tm)
         AddHandler tm.Tick, Sub()
                                 Dim frm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso blnMatch(f))
                                 If frm Is Nothing Then Exit Sub
@@ -40,6 +42,8 @@ Public Module Helper
                                      f.CntFP.cntFkey_Down_Chk(1)
                                  End Sub)
         mdlSK5011.Main()
+        mlstTimers.ForEach(Sub(tm) tm.Stop())
+        mlstTimers.Clear()
         If mexcFailure IsNot Nothing Then Throw New Exception("in the program's loop", mexcFailure)
     End Sub
 
