@@ -62,12 +62,20 @@ Public Module Helper
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(key)})
     End Sub
 
-    ''' <summary>Answers the next save dialog with strFile: the file name box, then its Save button.</summary>
+    ''' <summary>
+    ''' Answers the next save dialog: with strFile in the file name box and its Save button, or with
+    ''' its Cancel button when strFile is Nothing.
+    ''' </summary>
     Public Sub AnswerSave(ByVal strFile As String)
-        OnForm(Function(f) TypeOf f.AcceptButton Is Button AndAlso TypeOf f Is Form AndAlso Not f.GetType.Assembly.GetName.Name.StartsWith("SK5011"),
+        OnForm(Function(f) f.AcceptButton IsNot Nothing AndAlso f.GetType.Assembly IsNot GetType(mdlSK5011).Assembly,
                Sub(f)
-                   Dim cmb As ComboBox = Controls(f).OfType(Of ComboBox).First(Function(c) c.Text.Contains("."))
-                   cmb.Text = strFile
+                   If strFile Is Nothing Then
+                       CType(f.CancelButton, Button).PerformClick()
+                       Exit Sub
+                   End If
+                   Controls(f).OfType(Of ComboBox).First(Function(c) c.Text.EndsWith(Path.GetExtension(strFile), StringComparison.OrdinalIgnoreCase)).Text = strFile
+                   ''上書き確認
+                   OnForm(Function(m) m.GetType.Name = "MessageBoxForm", Sub(m) m.DialogResult = DialogResult.OK)
                    CType(f.AcceptButton, Button).PerformClick()
                End Sub)
     End Sub
