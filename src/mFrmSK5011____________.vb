@@ -550,7 +550,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
 
         Dim data As IDataObject = Clipboard.GetDataObject()
 
-        If data.GetDataPresent(DataFormats.Bitmap) Then
+        If data IsNot Nothing AndAlso data.GetDataPresent(DataFormats.Bitmap) Then
             bm = data.GetData(DataFormats.Bitmap)
             If gobjCommDB.gintSYS_TYPE = 0 Then
                 bm.Save("ScreenImage.bmp", System.Drawing.Imaging.ImageFormat.Bmp)

@@ -1,25 +1,10 @@
 Public Class CsvTests
     Private ReadOnly mstrFile As String = Path.GetFullPath("SK5011Test.csv")
 
-    ''' <summary>Opens the SK5011 screen for stores 101 to 103 over 2026/12/01 to 03, answers the save dialog, presses F8.</summary>
-    Private Function PressF8(ByVal strAnswer As String) As String
-        Dim strMsg As String = Nothing
-        Run(Sub(f)
-                OnForm(Of mFrmSK5011_ｱｲﾃﾑ別店別売上在庫)(Sub(s)
-                                                       AnswerSave(strAnswer)
-                                                       PressKey(s, Keys.F8)
-                                                       strMsg = s.CntFP.mcntFPstrMsg
-                                                       s.Close()
-                                                   End Sub)
-                Execute(f, "2026/12/01", "2026/12/03", 101, 102, 103)
-            End Sub)
-        Return strMsg
-    End Function
-
     <Fact>
     Public Sub F8_WritesTitleStoresColumnTitlesAndADepartmentALine()
         File.Delete(mstrFile)
-        Assert.Equal("ＣＳＶ書出しが完了しました", PressF8(mstrFile))
+        Assert.Equal("ＣＳＶ書出しが完了しました", PressOnScreen(Keys.F8, mstrFile))
         Dim strBlock As String = "{0}＿売上,{0}＿売上＿構成比,{0}＿在庫,{0}＿在庫＿構成比,{0}＿在庫回転日数,"
         Assert.Equal({"アイテム別店別売上在庫構成比(SK5011)", "", "店舗:本店 駅前店 郊外店 ",
                       "ｱｲﾃﾑ名称," & String.Format(strBlock, "本店") & String.Format(strBlock, "駅前店") & String.Format(strBlock, "郊外店"),
@@ -34,9 +19,9 @@ Public Class CsvTests
     Public Sub F8_FileInUseOrDialogCancelled_WritesNothing()
         File.WriteAllText(mstrFile, "in use")
         Using New FileStream(mstrFile, FileMode.Open, FileAccess.Read, FileShare.None)
-            Assert.Equal("ＣＳＶファイルは他で使用中です", PressF8(mstrFile))
+            Assert.Equal("ＣＳＶファイルは他で使用中です", PressOnScreen(Keys.F8, mstrFile))
         End Using
-        Assert.Equal("該当するデータがありません", PressF8(Nothing))
+        Assert.Equal("該当するデータがありません", PressOnScreen(Keys.F8, ""))
         Assert.Equal("in use", File.ReadAllText(mstrFile))
     End Sub
 End Class

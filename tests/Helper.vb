@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -57,6 +55,31 @@ Public Module Helper
         f.CntFP.cntFkey_Down_Chk(12)
     End Sub
 
+    ''' <summary>Opens the SK5011 screen for the seed's stores 101 to 103 over 2026/12/01 to 03 and runs act on it.</summary>
+    Public Sub OnScreen(ByVal act As Action(Of mFrmSK5011_ｱｲﾃﾑ別店別売上在庫))
+        Run(Sub(f)
+                OnForm(Of mFrmSK5011_ｱｲﾃﾑ別店別売上在庫)(Sub(s)
+                                                       Try
+                                                           act(s)
+                                                       Finally
+                                                           s.Close()
+                                                       End Try
+                                                   End Sub)
+                Execute(f, "2026/12/01", "2026/12/03", 101, 102, 103)
+            End Sub)
+    End Sub
+
+    ''' <summary>On the SK5011 screen: answers the next save dialog (see AnswerSave) when strAnswer is given, presses key, returns the message line.</summary>
+    Public Function PressOnScreen(ByVal key As Keys, Optional ByVal strAnswer As String = Nothing) As String
+        Dim strMsg As String = Nothing
+        OnScreen(Sub(s)
+                     If strAnswer IsNot Nothing Then AnswerSave(strAnswer)
+                     PressKey(s, key)
+                     strMsg = s.CntFP.mcntFPstrMsg
+                 End Sub)
+        Return strMsg
+    End Function
+
     ''' <summary>Presses a key on a form as the keyboard does, through its KeyDown.</summary>
     Public Sub PressKey(ByVal f As Form, ByVal key As Keys)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyEventArgs(key)})
@@ -64,12 +87,12 @@ Public Module Helper
 
     ''' <summary>
     ''' Answers the next save dialog: with strFile in the file name box and its Save button, or with
-    ''' its Cancel button when strFile is Nothing.
+    ''' its Cancel button when strFile is empty.
     ''' </summary>
     Public Sub AnswerSave(ByVal strFile As String)
         OnForm(Function(f) f.AcceptButton IsNot Nothing AndAlso f.GetType.Assembly IsNot GetType(mdlSK5011).Assembly,
                Sub(f)
-                   If strFile Is Nothing Then
+                   If strFile = "" Then
                        CType(f.CancelButton, Button).PerformClick()
                        Exit Sub
                    End If

@@ -1,18 +1,4 @@
 Public Class ScreenTests
-    ''' <summary>Opens the SK5011 screen for the seed's stores 101 to 103 over 2026/12/01 to 03 and runs act on it.</summary>
-    Private Sub OnScreen(ByVal act As Action(Of mFrmSK5011_ｱｲﾃﾑ別店別売上在庫))
-        Run(Sub(f)
-                OnForm(Of mFrmSK5011_ｱｲﾃﾑ別店別売上在庫)(Sub(s)
-                                                       Try
-                                                           act(s)
-                                                       Finally
-                                                           s.Close()
-                                                       End Try
-                                                   End Sub)
-                Execute(f, "2026/12/01", "2026/12/03", 101, 102, 103)
-            End Sub)
-    End Sub
-
     <Fact>
     Public Sub FunctionKeys_F1ClosesThroughKeyDown_DisabledF3DoesNothing()
         Dim strMsg As String = Nothing
