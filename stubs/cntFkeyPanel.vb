@@ -24,7 +24,7 @@ Namespace cntFkeyPanel
 
         Public Sub New()
             For intI As Integer = 1 To C_KEYS
-                mbtnKey(intI) = New Button With {.Tag = intI, .TabStop = False}
+                mbtnKey(intI) = New Button With {.Tag = intI, .TabStop = False, .Font = New Font(Font.FontFamily, 11)}
                 AddHandler mbtnKey(intI).Click, Sub(sender As Object, e As EventArgs) cntFkey_Down_Chk(sender.Tag)
             Next
             Controls.AddRange(mbtnKey.Skip(1).ToArray())
