@@ -473,6 +473,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             Case C_F終了
                 ''終了
                 Me.Close()
+                Exit Sub
             Case Else
         End Select
 
@@ -499,6 +500,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                 gintPrintType = LI_FLAGS1
                 ''印刷出力フォーム表示
                 frmPrint.ShowDialog()
+                frmPrint.Dispose()
                 frmPrint = Nothing
 
             Case C_F即印刷
@@ -508,6 +510,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                 gintPrintType = LI_FLAGS2
                 ''印刷出力フォーム表示
                 frmPrint.ShowDialog()
+                frmPrint.Dispose()
                 frmPrint = Nothing
 
             Case C_FＰＤＦ
@@ -528,6 +531,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                     gintPrintType = LI_FLAGS3
                     ''印刷出力フォーム表示
                     frmPrint.ShowDialog()
+                    frmPrint.Dispose()
                     frmPrint = Nothing
                 End If
 
@@ -536,6 +540,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                 Call subＣＳＶ書出処理()
             Case Else
         End Select
+        If frmPrint IsNot Nothing Then frmPrint.Dispose()
         e = 0
     End Sub
     ''' <summary>
