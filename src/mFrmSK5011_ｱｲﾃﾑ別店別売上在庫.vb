@@ -881,14 +881,14 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         objKeyTenpo(0) = mRow_Csv.Item("TENPO")
         drFindWork_Tenpo = gdtbTenpoTotal.Rows.Find(objKeyTenpo)
         If drFindWork_Tenpo Is Nothing Then
-            mstrData = mstrData & Format(0, "###0.00").ToString() & ","
+            mstrData = mstrData & Format(0, "###0.00") & ","
         Else
             ' A store missing from gdtbTenpoTotal, or a zero on either side, prints 0.00 instead
             ' of dividing.
             If CDec(mRow_Csv.Item("URIAGE")) = 0 Or CDec(drFindWork_Tenpo.Item("URIAGE")) = 0 Then
-                mstrData = mstrData & Format(0, "###0.00").ToString() & ","
+                mstrData = mstrData & Format(0, "###0.00") & ","
             Else
-                mstrData = mstrData & Format$(((CDec(mRow_Csv.Item("URIAGE")) / CDec(drFindWork_Tenpo.Item("URIAGE"))) * 100), "###0.00").ToString() & ","
+                mstrData = mstrData & Format$(((CDec(mRow_Csv.Item("URIAGE")) / CDec(drFindWork_Tenpo.Item("URIAGE"))) * 100), "###0.00") & ","
             End If
         End If
 
@@ -898,13 +898,13 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         objKeyTenpo(0) = mRow_Csv.Item("TENPO")
         drFindWork_Tenpo = gdtbTenpoTotal.Rows.Find(objKeyTenpo)
         If drFindWork_Tenpo Is Nothing Then
-            mstrData = mstrData & Format(0, "###0.00").ToString() & ","
+            mstrData = mstrData & Format(0, "###0.00") & ","
         Else
             ''在庫構成比
             If CDec(mRow_Csv.Item("ZAIKO")) = 0 Or CDec(drFindWork_Tenpo.Item("ZAIKO")) = 0 Then
-                mstrData = mstrData & Format(0, "###0.00").ToString() & ","
+                mstrData = mstrData & Format(0, "###0.00") & ","
             Else
-                mstrData = mstrData & Format$(((CDec(mRow_Csv.Item("ZAIKO")) / CDec(drFindWork_Tenpo.Item("ZAIKO"))) * 100), "###0.00").ToString() & ","
+                mstrData = mstrData & Format$(((CDec(mRow_Csv.Item("ZAIKO")) / CDec(drFindWork_Tenpo.Item("ZAIKO"))) * 100), "###0.00") & ","
             End If
         End If
 
@@ -913,17 +913,17 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         Dim lngDate_Count As Long
         lngDate_Count = 0
 
-        dtDateFrom = DirectCast(gFrmプリント範囲.txt年月日３From, TextBox).Text
-        dtDateTo = DirectCast(gFrmプリント範囲.txt年月日３To, TextBox).Text
+        dtDateFrom = gFrmプリント範囲.txt年月日３From.Text
+        dtDateTo = gFrmプリント範囲.txt年月日３To.Text
         lngDate_Count = DateDiff(DateInterval.Day, dtDateFrom, dtDateTo) + 1
 
         If (CDec(mRow_Csv.Item("ZAIKO")) = 0 Or CDec(mRow_Csv.Item("ZITU_URIAGE")) + CDec(mRow_Csv.Item("NEBIK")) = 0) Then
-            mstrData = mstrData & Format(0, "###0.00").ToString() & ","
+            mstrData = mstrData & Format(0, "###0.00") & ","
         Else
             ''在庫回転日数
             mstrData = mstrData & Format$(CDec(mRow_Csv.Item("ZAIKO")) / _
                                (CDec(mRow_Csv.Item("ZITU_URIAGE")) + CDec(mRow_Csv.Item("NEBIK"))) * _
-                               lngDate_Count, "###0.00").ToString() & ","
+                               lngDate_Count, "###0.00") & ","
 
 
         End If
@@ -1175,8 +1175,8 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             End If
         End If
 
-        dtDateFrom = DirectCast(gFrmプリント範囲.txt年月日３From, TextBox).Text
-        dtDateTo = DirectCast(gFrmプリント範囲.txt年月日３To, TextBox).Text
+        dtDateFrom = gFrmプリント範囲.txt年月日３From.Text
+        dtDateTo = gFrmプリント範囲.txt年月日３To.Text
         lngDate_Count = DateDiff(DateInterval.Day, dtDateFrom, dtDateTo) + 1
 
         ' Same turnover formula as a store cell, over the department sums.
@@ -1243,8 +1243,8 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             End If
         End If
 
-        dtDateFrom = DirectCast(gFrmプリント範囲.txt年月日３From, TextBox).Text
-        dtDateTo = DirectCast(gFrmプリント範囲.txt年月日３To, TextBox).Text
+        dtDateFrom = gFrmプリント範囲.txt年月日３From.Text
+        dtDateTo = gFrmプリント範囲.txt年月日３To.Text
         ' Days in the selected range, both ends counted: the 1st to the 30th gives 30. The text
         ' boxes are converted to Date implicitly, so text that is not a date throws.
         lngDate_Count = DateDiff(DateInterval.Day, dtDateFrom, dtDateTo) + 1
@@ -1321,8 +1321,8 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             Dim lngDate_Count As Long
             lngDate_Count = 0
 
-            dtDateFrom = DirectCast(gFrmプリント範囲.txt年月日３From, TextBox).Text
-            dtDateTo = DirectCast(gFrmプリント範囲.txt年月日３To, TextBox).Text
+            dtDateFrom = gFrmプリント範囲.txt年月日３From.Text
+            dtDateTo = gFrmプリント範囲.txt年月日３To.Text
             lngDate_Count = DateDiff(DateInterval.Day, dtDateFrom, dtDateTo) + 1
 
             If (mdecTtl_Zaiko = 0 Or mdecTtl_Zitu_Uriage + mdecTtl_Nebik = 0) Then
@@ -1378,8 +1378,8 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             Dim dtDateTo As Date
             Dim lngDate_Count As Long
             lngDate_Count = 0
-            dtDateFrom = DirectCast(gFrmプリント範囲.txt年月日３From, TextBox).Text
-            dtDateTo = DirectCast(gFrmプリント範囲.txt年月日３To, TextBox).Text
+            dtDateFrom = gFrmプリント範囲.txt年月日３From.Text
+            dtDateTo = gFrmプリント範囲.txt年月日３To.Text
             lngDate_Count = DateDiff(DateInterval.Day, dtDateFrom, dtDateTo) + 1
             If (mdecTenpo_Zaiko(intK) = 0 Or mdecTenpo_Zitu_Uriage(intK) + mdecTenpo_Nebik(intK) = 0) Then
                 mrs店別ｱｲﾃﾑ別売上在庫構成比.MRows(intI)(intJ, C_在庫回転日数行).Value = 0

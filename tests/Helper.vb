@@ -93,13 +93,13 @@ Public Module Helper
         OnForm(Function(f) f.AcceptButton IsNot Nothing AndAlso f.GetType.Assembly IsNot GetType(mdlSK5011).Assembly,
                Sub(f)
                    If strFile = "" Then
-                       CType(f.CancelButton, Button).PerformClick()
+                       f.CancelButton.PerformClick()
                        Exit Sub
                    End If
                    Controls(f).OfType(Of ComboBox).First(Function(c) c.Text.EndsWith(Path.GetExtension(strFile), StringComparison.OrdinalIgnoreCase)).Text = strFile
                    ''上書き確認
                    OnForm(Function(m) m.GetType.Name = "MessageBoxForm", Sub(m) m.DialogResult = DialogResult.OK)
-                   CType(f.AcceptButton, Button).PerformClick()
+                   f.AcceptButton.PerformClick()
                End Sub)
     End Sub
 
