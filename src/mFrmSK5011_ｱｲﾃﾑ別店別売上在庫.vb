@@ -174,7 +174,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' </summary>
     Private Sub 店舗表示処理()
         Dim intI As Integer
-        Dim strTenpoCd As String = ""
         Dim strTenpoNm As String = ""
 
         If gudt項目Data(C_店舗).mintFlag = LI_FLAGS0 Then
@@ -183,7 +182,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                 ''明細_複数
                 For intI = 0 To gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max - 1
                     If gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intI).blnTSEL = True Then
-                        strTenpoCd = strTenpoCd & Format$(gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intI).intCd, "####0") & ","
                         strTenpoNm = strTenpoNm & gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intI).strTNM.Trim & ","
                     End If
                 Next intI
@@ -208,27 +206,20 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' re-sorted by TENPO before the store totals.
     ''' </summary>
     Private Sub ｱｲﾃﾑ別店別売上在庫表示処理()
-        Dim intI As Integer
         Dim intJ As Integer
         Dim intK As Integer
         Dim intL As Integer
         Dim intM As Integer
         Dim intN As Integer
 
-        Dim dtWorkMRow As DataTable
         Dim objKeyMain(1) As Object
         Dim drFindMain As DataRow
 
-        Dim intX As Integer
-        Dim intY As Integer
-        Dim intZ As Integer
         intK = 0
-        intZ = 0
 
         ' Start from one record. A record is added for each department break and one more for TTL.
         Me.mrs店別ｱｲﾃﾑ別売上在庫構成比.MaxMRows = 1
         'ﾍｯﾀﾞｰ設定
-        intI = 0  ''MROWS配列META数
         intJ = 0  ''MROWS配列ITEM数
         intN = 0
 
@@ -241,7 +232,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
 
             ' The template is cloned, cut back to the columns up to TTL for the current store
             ' count, and set back, so the sheet shows exactly the store columns plus TTL.
-            Dim new_tmpl As New GrapeCity.Win.ElTabelle.Template
+            Dim new_tmpl As GrapeCity.Win.ElTabelle.Template
             ''ページモード終了
             ''テンプレートを複製
             new_tmpl = DirectCast(.Template.Clone(), GrapeCity.Win.ElTabelle.Template)
@@ -572,7 +563,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' header and every detail line were written.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strCSV_Write_File_Name As String
         Dim intCSV_Write_Status As Integer
 
         With gobjCommDB
@@ -603,8 +593,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
 
         gobjCommDB.pfcCSV_Write_Main()
-        ''処理結果、書込ファイル名（パス付）取得
-        strCSV_Write_File_Name = gobjCommDB.mstrCSV_Write_File_Name
+        ''処理結果取得
         intCSV_Write_Status = gobjCommDB.mintCSV_Write_Status
 
         If intCSV_Write_Status = LI_FLAGS0 Then
@@ -690,13 +679,11 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
 
     Private Function fncCSV_Write_Title_Tenpo() As Boolean
         Dim intI As Integer
-        Dim strTenpoCd As String = ""
         Dim strData As String = ""
         Dim strTenpoNm As String = ""
 
         For intI = 0 To gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max - 1
             If gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intI).blnTSEL = True Then
-                strTenpoCd = strTenpoCd & Format$(gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intI).intCd, "####0") & ","
                 ' Names are joined with spaces, not commas, so the store list stays in one CSV
                 ' field.
                 strTenpoNm = strTenpoNm & gFrmプリント範囲.gFrm店舗選択.mudtTENPO_SET(intI).strTNM.Trim & " "
@@ -726,12 +713,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' <remarks></remarks>
     Private Function fncCSV_Write_Title() As Boolean
         Dim intI As Integer
-        Dim intK As Integer
-        Dim intX As Integer
-
-        intK = 0
-
-        intX = 0
 
         Dim strData As String = ""
         Dim drWorkMRow As DataRow = Nothing
@@ -771,14 +752,11 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' </summary>
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim intCount As Integer
         Dim intI As Integer
         Dim intCol As Integer
         Dim intBumonCD As Integer
-        Dim intTenpoCD As Integer
         Dim intJ As Integer
         Dim intM As Integer
-        intCount = gdtbMain.Columns.Count
 
         intI = 0
         intCol = 0
@@ -940,7 +918,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         Dim intI As Integer
         Dim intJ As Integer
 
-        Dim drWork_Temp1 As DataTable
         Dim drWork_Temp2 As DataTable
         Dim drWork_Temp3 As DataTable
         Dim drWork_Temp4 As DataTable
@@ -957,12 +934,10 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
 
         ' Clone carries gdtbMain's two-column primary key (TENPO, BUMON), which the two-value Find
         ' calls need.
-        drWork_Temp1 = gdtbMain.Clone()
         drWork_Temp2 = gdtbMain.Clone()
         drWork_Temp3 = gdtbMain.Clone()
 
         ReDim objKeyMain(1)
-        drWork = drWork_Temp2.NewRow
 
         ''全データをループし、キー単位にデータの欠落をチェックする
         For intI = 0 To gdtbTenpoTotal.Rows.Count - 1
@@ -1009,7 +984,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         drWork_Temp2 = dtWork
 
 
-        drWork_Buf = drWork_Temp3.NewRow
         For intI = 0 To drWork_Temp2.Rows.Count - 1
 
             drWork_Buf = drWork_Temp2.Rows(intI)
@@ -1064,7 +1038,6 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' extension. Returns the write status, and the caller opens the print form only on LI_FLAGS0.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strPDF_File_Name As String
         Dim intRet As Integer
 
         'CSVタイトル
@@ -1083,8 +1056,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
 
         gobjCommDB.pfcCSV_Write_Main()
-        ''処理結果、書込ファイル名（パス付）取得
-        strPDF_File_Name = gobjCommDB.mstrCSV_Write_File_Name
+        ''処理結果取得
         intRet = gobjCommDB.mintCSV_Write_Status
 
         If intRet = LI_FLAGS0 Then
