@@ -87,7 +87,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
     ''' Sets up the header panel and function keys, then fills the store label and the sheet. F3 is
     ''' labelled but disabled, while F1 and F5 to F8 are active.
     ''' </summary>
-    Private Sub FrmSK5011_ｱｲﾃﾑ別店別売上在庫_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmSK5011_ｱｲﾃﾑ別店別売上在庫_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ''ヘッダー部
         gHeaderTitle = gudt項目Data(0).mstrMemo1.TrimEnd()
 
@@ -354,7 +354,7 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                 intK = intK + 1
             Loop
 
-            Dim dtTest As DataView
+            Dim dvSort As DataView
             Dim strSort As String
             Dim drFindOrder As DataRowView
             Dim dtWork As DataTable
@@ -363,11 +363,11 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             ' sorted copy replaces the shared gdtbMain. Clear runs only after ImportRow has copied
             ' the rows, so it empties only the old table.
             strSort = "TENPO , BUMON "
-            dtTest = gdtbMain.DefaultView
+            dvSort = gdtbMain.DefaultView
             dtWork = gdtbMain.Clone()
 
-            dtTest.Sort = strSort
-            For Each drFindOrder In dtTest
+            dvSort.Sort = strSort
+            For Each drFindOrder In dvSort
                 dtWork.ImportRow(drFindOrder.Row)
             Next
 
@@ -715,20 +715,20 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         Dim intI As Integer
 
         Dim strData As String = ""
-        Dim drWorkMRow As DataRow = Nothing
+        Dim drWork_Tenpo As DataRow = Nothing
 
         ' Column titles are the item name, then five per store in gdtbTenpoTotal order, with no
         ' TTL columns. 3 stores give 16 fields, each followed by a comma. The order must match the
         ' five fields subCSVﾃﾞｰﾀ作成 appends.
         strData = "ｱｲﾃﾑ名称,"
         For intI = 0 To gdtbTenpoTotal.Rows.Count - 1
-            drWorkMRow = gdtbTenpoTotal.Rows(intI)
-            strData = strData & gFnc店舗名称取得(drWorkMRow.Item("TENPO")) & "＿売上,"
+            drWork_Tenpo = gdtbTenpoTotal.Rows(intI)
+            strData = strData & gFnc店舗名称取得(drWork_Tenpo.Item("TENPO")) & "＿売上,"
 
-            strData = strData & gFnc店舗名称取得(drWorkMRow.Item("TENPO")) & "＿売上＿構成比,"
-            strData = strData & gFnc店舗名称取得(drWorkMRow.Item("TENPO")) & "＿在庫,"
-            strData = strData & gFnc店舗名称取得(drWorkMRow.Item("TENPO")) & "＿在庫＿構成比,"
-            strData = strData & gFnc店舗名称取得(drWorkMRow.Item("TENPO")) & "＿在庫回転日数,"
+            strData = strData & gFnc店舗名称取得(drWork_Tenpo.Item("TENPO")) & "＿売上＿構成比,"
+            strData = strData & gFnc店舗名称取得(drWork_Tenpo.Item("TENPO")) & "＿在庫,"
+            strData = strData & gFnc店舗名称取得(drWork_Tenpo.Item("TENPO")) & "＿在庫＿構成比,"
+            strData = strData & gFnc店舗名称取得(drWork_Tenpo.Item("TENPO")) & "＿在庫回転日数,"
         Next
 
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) = True Then
@@ -768,17 +768,17 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         gFrmプリント範囲.CntFP.mcntFPintPbar(LI_FLAGS1) = intI
 
         '' 　店舗単位でソート
-        Dim dtTest As DataView
+        Dim dvSort As DataView
         Dim strSort As String
         Dim drFindOrder As DataRowView
         Dim dtWork As DataTable
 
         strSort = "TENPO , BUMON "
-        dtTest = gdtbMain.DefaultView
+        dvSort = gdtbMain.DefaultView
         dtWork = gdtbMain.Clone()
 
-        dtTest.Sort = strSort
-        For Each drFindOrder In dtTest
+        dvSort.Sort = strSort
+        For Each drFindOrder In dvSort
             dtWork.ImportRow(drFindOrder.Row)
         Next
 
@@ -918,9 +918,9 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
         Dim intI As Integer
         Dim intJ As Integer
 
-        Dim drWork_Temp2 As DataTable
-        Dim drWork_Temp3 As DataTable
-        Dim drWork_Temp4 As DataTable
+        Dim dtWork_Key As DataTable
+        Dim dtWork_Csv As DataTable
+        Dim dtWork_Sort As DataTable
         Dim drWork As DataRow
         Dim drWork_Buf As DataRow
         Dim drWork_Tenpo As DataRow
@@ -934,8 +934,8 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
 
         ' Clone carries gdtbMain's two-column primary key (TENPO, BUMON), which the two-value Find
         ' calls need.
-        drWork_Temp2 = gdtbMain.Clone()
-        drWork_Temp3 = gdtbMain.Clone()
+        dtWork_Key = gdtbMain.Clone()
+        dtWork_Csv = gdtbMain.Clone()
 
         ReDim objKeyMain(1)
 
@@ -950,43 +950,43 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
                     objKeyMain(0) = drWork_Tenpo.Item("TENPO")
                     objKeyMain(1) = drWork_Bumon.Item("BUMON")
 
-                    drFindItem = drWork_Temp2.Rows.Find(objKeyMain)
+                    drFindItem = dtWork_Key.Rows.Find(objKeyMain)
 
                     If drFindItem Is Nothing Then
-                        drWork = drWork_Temp2.NewRow
+                        drWork = dtWork_Key.NewRow
                         drWork.Item("TENPO") = drWork_Tenpo.Item("TENPO")
                         drWork.Item("BUMON") = drWork_Bumon.Item("BUMON")
                         drWork.Item("URIAGE") = 0
                         drWork.Item("ZAIKO") = 0
                         drWork.Item("NEBIK") = 0
                         drWork.Item("ZITU_URIAGE") = 0
-                        drWork_Temp2.Rows.Add(drWork)
+                        dtWork_Key.Rows.Add(drWork)
                     End If
                 End If
             Next
         Next
 
         '' '''' 店舗 部門 でソート
-        Dim dtTest As DataView
+        Dim dvSort As DataView
         Dim strSort As String
         Dim drFindOrder As DataRowView
         Dim dtWork As DataTable
         strSort = "TENPO , BUMON "
-        dtTest = drWork_Temp2.DefaultView
-        dtWork = drWork_Temp2.Clone()
+        dvSort = dtWork_Key.DefaultView
+        dtWork = dtWork_Key.Clone()
 
-        dtTest.Sort = strSort
-        For Each drFindOrder In dtTest
+        dvSort.Sort = strSort
+        For Each drFindOrder In dvSort
             dtWork.ImportRow(drFindOrder.Row)
         Next
 
-        drWork_Temp2.Clear()
-        drWork_Temp2 = dtWork
+        dtWork_Key.Clear()
+        dtWork_Key = dtWork
 
 
-        For intI = 0 To drWork_Temp2.Rows.Count - 1
+        For intI = 0 To dtWork_Key.Rows.Count - 1
 
-            drWork_Buf = drWork_Temp2.Rows(intI)
+            drWork_Buf = dtWork_Key.Rows(intI)
 
             objKeyMain(0) = drWork_Buf.Item("TENPO")
             objKeyMain(1) = drWork_Buf.Item("BUMON")
@@ -995,42 +995,42 @@ Public Class mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             drFindItem = gdtbMain.Rows.Find(objKeyMain)
 
             If drFindItem Is Nothing Then
-                drWork = drWork_Temp3.NewRow
+                drWork = dtWork_Csv.NewRow
                 drWork.Item("TENPO") = drWork_Buf.Item("TENPO")
                 drWork.Item("BUMON") = drWork_Buf.Item("BUMON")
                 drWork.Item("URIAGE") = 0
                 drWork.Item("ZAIKO") = 0
                 drWork.Item("NEBIK") = 0
                 drWork.Item("ZITU_URIAGE") = 0
-                drWork_Temp3.Rows.Add(drWork)
+                dtWork_Csv.Rows.Add(drWork)
             Else
-                drWork = drWork_Temp3.NewRow
+                drWork = dtWork_Csv.NewRow
                 drWork.Item("TENPO") = drWork_Buf.Item("TENPO")
                 drWork.Item("BUMON") = drWork_Buf.Item("BUMON")
                 drWork.Item("URIAGE") = drFindItem.Item("URIAGE")
                 drWork.Item("ZAIKO") = drFindItem.Item("ZAIKO")
                 drWork.Item("NEBIK") = drFindItem.Item("NEBIK")
                 drWork.Item("ZITU_URIAGE") = drFindItem.Item("ZITU_URIAGE")
-                drWork_Temp3.Rows.Add(drWork)
+                dtWork_Csv.Rows.Add(drWork)
             End If
         Next
 
-        gdtbMain = drWork_Temp3
+        gdtbMain = dtWork_Csv
 
         ''''' '''' 部門 店舗でソート
         strSort = "BUMON , TENPO "
-        dtTest = drWork_Temp3.DefaultView
-        drWork_Temp4 = drWork_Temp3.Clone()
+        dvSort = dtWork_Csv.DefaultView
+        dtWork_Sort = dtWork_Csv.Clone()
 
-        dtTest.Sort = strSort
-        For Each drFindOrder In dtTest
-            drWork_Temp4.ImportRow(drFindOrder.Row)
+        dvSort.Sort = strSort
+        For Each drFindOrder In dvSort
+            dtWork_Sort.ImportRow(drFindOrder.Row)
         Next
 
-        ' This clears Temp3, which gdtbMain still points at. Temp4 already holds copies from
-        ' ImportRow.
+        ' This clears dtWork_Csv, which gdtbMain still points at. dtWork_Sort already holds copies
+        ' from ImportRow.
         gdtbMain.Clear()
-        gdtbMain = drWork_Temp4
+        gdtbMain = dtWork_Sort
 
     End Sub
     ''' <summary>
