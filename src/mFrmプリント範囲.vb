@@ -137,7 +137,7 @@ Public Class mFrmプリント範囲
         gdtbBumonTotal.PrimaryKey = {gdtbBumonTotal.Columns("BUMON")}
 
         CntFP.mcntFPstrMsg = ""
-        Call CntFP.cntsubFP_Disp(5)
+        Call CntFP.cntsubFP_Disp(LO5)
         Using frm As New mFrmSK5011_ｱｲﾃﾑ別店別売上在庫
             frm.ShowDialog()
         End Using

@@ -159,6 +159,6 @@ Public Module mdlSK5011
         If gobjCommDB.FncGET_MSG(intNo, intNo) Then
             cnt.mcntFPstrMsg = gobjCommDB.mstrMsg_1
         End If
-        Call cnt.cntsubFP_Disp(5)
+        Call cnt.cntsubFP_Disp(LO5)
     End Sub
 End Module
